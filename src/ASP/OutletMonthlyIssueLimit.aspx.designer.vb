@@ -148,7 +148,7 @@ Namespace ASP
             div.TemplateControl = Me
             div.ID = "divHead"
             div.Attributes("class") = "LGBorder"
-            div.Attributes("style") = "top: 0px; left: 0px;" & vbCrLf & "                    background-color:rgb(221,221,221); width: 100%; padding-top: 13px; padding-left: 0px; padding-right: 0px;" & vbCrLf & "                    padding-top: 5px; text-align: Left; height: 32px;"
+            div.Attributes("style") = "top: 0px; left: 0px;" & vbCrLf & "                    background-color:rgb(221,221,221); width: 100%; padding-left: 0px; padding-right: 0px;" & vbCrLf & "                    padding-top: 5px; text-align: Left; height: 32px;"
             Dim parser As IParserAccessor = div
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    <font style=""color: black; font-size: 14px; line-height: normal; padding-left: 10px;" & vbCrLf & "                        font-weight: bold;"">Monthly Issue Limit</font>" & vbCrLf & "                "))
             Return div

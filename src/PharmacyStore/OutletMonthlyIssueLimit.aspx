@@ -53,7 +53,7 @@
         
                 <!--Top Header-->
                 <div id="divHead" runat="server" class="LGBorder" style="top: 0px; left: 0px;
-                    background-color:rgb(221,221,221); width: 100%; padding-top: 13px; padding-left: 0px; padding-right: 0px;
+                    background-color:rgb(221,221,221); width: 100%; padding-left: 0px; padding-right: 0px;
                     padding-top: 5px; text-align: Left; height: 32px;">
                     <font style="color: black; font-size: 14px; line-height: normal; padding-left: 10px;
                         font-weight: bold;">Monthly Issue Limit</font>
