@@ -62,7 +62,7 @@ start)
 test)
     install; database; build
     dotnet build tests/App.Tests.vbproj -nologo -v q
-    started=""
+    started=""; mkdir -p run
     if ! curl -sf -o /dev/null "$PAGE"; then serve; started=1; fi
     rc=0
     mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/bin/App.Tests.dll | tee run/tests.log || rc=$?

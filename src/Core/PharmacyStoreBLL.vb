@@ -16,7 +16,7 @@ Namespace Cylaza.Mediware.CAS.Core
         Public Function LoadMonthlyIssueLimitDDL(ByVal hoCode As String, ByVal itemCode As String) As List(Of StoreIssueLimitDto)
             Dim _list As New List(Of StoreIssueLimitDto)
             Using _conn = OpenConnection(), _cmd As New NpgsqlCommand("SELECT l.ou_code, o.ou_desc, l.it_code, l.mh_code, l.oln_year, " & MonthColumns.Replace("oln_", "l.oln_") &
-                    " FROM outlet_issue_limits l JOIN outlets o ON o.ou_code = l.ou_code WHERE l.mh_code = @mh_code AND l.it_code = @it_code ORDER BY o.ou_desc", _conn)
+                    " FROM outlet_issue_limits l JOIN outlets o ON o.ou_code = l.ou_code WHERE l.mh_code = @mh_code AND l.it_code = @it_code ORDER BY l.ou_code", _conn)
                 _cmd.Parameters.AddWithValue("mh_code", hoCode)
                 _cmd.Parameters.AddWithValue("it_code", itemCode)
                 Using _reader = _cmd.ExecuteReader()
