@@ -176,7 +176,7 @@ Partial Public Class OutletMonthlyIssueLimit
 
             _storeIssue = New StoreIssueLimitDto
 
-            If DirectCast(rptIssueLimit.Rows(index).FindControl("hdnOutletCode"), HtmlInputHidden).Value <> DirectCast(rptIssueLimit.Rows(e.RowIndex).FindControl("hdnOutletCode"), HtmlInputHidden).Value Then
+            If DirectCast(rptIssueLimit.Rows(index).FindControl("hdnOutletCode"), HtmlInputHidden).Value = DirectCast(rptIssueLimit.Rows(e.RowIndex).FindControl("hdnOutletCode"), HtmlInputHidden).Value Then _storeIssue.Delete = True
 
 
                 _storeIssue.SLNO = _slNo
@@ -201,7 +201,6 @@ Partial Public Class OutletMonthlyIssueLimit
                 _slNo = _slNo + 1
 
 
-            End If
             If DirectCast(rptIssueLimit.Rows(index).FindControl("hdnGrdMode"), HtmlInputHidden).Value = "SaveNew" Then _storeIssue.SaveNew = True
             If DirectCast(rptIssueLimit.Rows(index).FindControl("hdnGrdMode"), HtmlInputHidden).Value = "Update" Then _storeIssue.Update = True
             If DirectCast(rptIssueLimit.Rows(index).FindControl("hdnGrdMode"), HtmlInputHidden).Value = "DeleteRow" Then _storeIssue.Delete = True

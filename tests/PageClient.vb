@@ -46,6 +46,11 @@ Public Class PageClient
         Return "rptIssueLimit$ctl" & (index + 2).ToString("00") & "$"
     End Function
 
+    Public Function Field(ByVal name As String) As String
+        Dim _name As String = _fields.Keys.SingleOrDefault(Function(n) n = name OrElse n.EndsWith("$" & name))
+        Return If(_name Is Nothing, Nothing, _fields(_name))
+    End Function
+
     Public Sub SetField(ByVal name As String, ByVal value As String)
         _fields(FullName(_fields.Keys, name)) = value
     End Sub
