@@ -95,6 +95,7 @@ Namespace ASP
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
             parser.AddParsedSubObject(BuildJqueryUiLink())
             parser.AddParsedSubObject(BuildStoreLink())
+            parser.AddParsedSubObject(New LiteralControl("<script src=""OutletMonthlyIssueLimit.js"" type=""text/javascript""></script>"))
             parser.AddParsedSubObject(BuildPageTitle())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf &
                 "    <style type=""text/css"">" & vbCrLf &

@@ -38,6 +38,28 @@ Namespace Cylaza.Mediware.CAS.Core
             Return _list
         End Function
 
+        Public Function LoadItemLookup(ByVal text As String) As Dictionary(Of String, String)
+            Return LoadLookup("SELECT it_code, it_desc FROM items WHERE strpos(lower(it_desc), lower(@text)) > 0 ORDER BY it_desc", text, Nothing)
+        End Function
+
+        Public Function LoadOutletLookup(ByVal hoCode As String, ByVal text As String) As Dictionary(Of String, String)
+            Return LoadLookup("SELECT ou_code, ou_desc FROM outlets WHERE mh_code = @mh_code AND strpos(lower(ou_desc), lower(@text)) > 0 ORDER BY ou_desc", text, hoCode)
+        End Function
+
+        Private Function LoadLookup(ByVal sql As String, ByVal text As String, ByVal hoCode As String) As Dictionary(Of String, String)
+            Dim _lookup As New Dictionary(Of String, String)
+            Using _conn = OpenConnection(), _cmd As New NpgsqlCommand(sql, _conn)
+                _cmd.Parameters.AddWithValue("text", text)
+                _cmd.Parameters.AddWithValue("mh_code", If(hoCode, ""))
+                Using _reader = _cmd.ExecuteReader()
+                    While _reader.Read()
+                        _lookup(_reader.GetString(0)) = _reader.GetString(1)
+                    End While
+                End Using
+            End Using
+            Return _lookup
+        End Function
+
         Public Function SaveMonthlyIssueLimit(ByVal storeIssueList As List(Of StoreIssueLimitDto), ByVal hoCode As String) As List(Of StoreIssueLimitDto)
             Dim _insert As String = "INSERT INTO outlet_issue_limits (mh_code, it_code, ou_code, oln_year, " & MonthColumns & ") VALUES (@mh_code, @it_code, @ou_code, @oln_year, " & MonthColumns.Replace("oln_", "@oln_") &
                 ") ON CONFLICT (mh_code, it_code, ou_code) DO UPDATE SET oln_year = EXCLUDED.oln_year"

@@ -11,6 +11,7 @@
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet"
         type="text/css" />
         <link href="../CSS/Store.css" rel="stylesheet" type="text/css" />
+    <script src="OutletMonthlyIssueLimit.js" type="text/javascript"></script>
     <title></title>
     <style type="text/css">
         @keyframes colours
