@@ -12,18 +12,18 @@ Partial Public Class OutletMonthlyIssueLimit
     Dim _storeIssueList As List(Of StoreIssueLimitDto) = New List(Of StoreIssueLimitDto)
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not (IsPostBack) Then
-            If (IsNothing(Request.QueryString("Counter")) = False) Then
+            If (IsNothing(Request.QueryString("Counter")) = False) AndAlso IsNothing(Session("StoreCounter")) Then
                 hdnCounter.Value = Request.QueryString("Counter")
             Else
                 hdnCounter.Value = Session("StoreCounter")
             End If
 
-            If (IsNothing(Request.QueryString("Hocode")) = False) Then
+            If (IsNothing(Request.QueryString("Hocode")) = False) AndAlso IsNothing(Session("HoCode")) Then
                 hdnHocode.Value = Request.QueryString("Hocode")
             Else
                 hdnHocode.Value = Session("HoCode")
             End If
-            If (IsNothing(Request.QueryString("User")) = False) Then
+            If (IsNothing(Request.QueryString("User")) = False) AndAlso IsNothing(Session("UserCode")) Then
                 hdnUsercode.Value = Request.QueryString("User")
             Else
                 hdnUsercode.Value = Session("UserCode")
@@ -268,6 +268,7 @@ Partial Public Class OutletMonthlyIssueLimit
                     _storeIssue.IT_CODE = DirectCast(rptIssueLimit.Rows(index).FindControl("hdnItemCodetbl"), HtmlInputHidden).Value
                     _storeIssue.MH_CODE = DirectCast(rptIssueLimit.Rows(index).FindControl("hdnMhCode"), HtmlInputHidden).Value
                     _storeIssue.OLN_YEAR = DirectCast(rptIssueLimit.Rows(index).FindControl("hdnYear"), HtmlInputHidden).Value
+                    _storeIssue.SaveNew = DirectCast(Me.ViewState("Gridlist"), DataTable).Rows(index)("SaveNew")
                     _storeIssue.Update = True
                 Else
                     _storeIssue.SLNO = index + 1
@@ -357,51 +358,51 @@ Partial Public Class OutletMonthlyIssueLimit
                     _genFun.RunScript(Me, "ShowError('Warning','Please Select Outlet');", True)
                     DirectCast(Row1.FindControl("txtOutletFoot"), TextBox).Focus()
                 Else
-                    If Len(DirectCast(Row1.FindControl("txtJanFoot"), TextBox).Text) <= 0 Then
+                    If Val(DirectCast(Row1.FindControl("txtJanFoot"), TextBox).Text) <= 0 Then
                         _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                         DirectCast(Row1.FindControl("txtJanFoot"), TextBox).Focus()
                     Else
-                        If Len(DirectCast(Row1.FindControl("txtFebFoot"), TextBox).Text) <= 0 Then
+                        If Val(DirectCast(Row1.FindControl("txtFebFoot"), TextBox).Text) <= 0 Then
                             _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                             DirectCast(Row1.FindControl("txtFebFoot"), TextBox).Focus()
                         Else
-                            If Len(DirectCast(Row1.FindControl("txtMarFoot"), TextBox).Text) <= 0 Then
+                            If Val(DirectCast(Row1.FindControl("txtMarFoot"), TextBox).Text) <= 0 Then
                                 _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                 DirectCast(Row1.FindControl("txtMarFoot"), TextBox).Focus()
                             Else
-                                If Len(DirectCast(Row1.FindControl("txtAprFoot"), TextBox).Text) <= 0 Then
+                                If Val(DirectCast(Row1.FindControl("txtAprFoot"), TextBox).Text) <= 0 Then
                                     _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                     DirectCast(Row1.FindControl("txtAprFoot"), TextBox).Focus()
                                 Else
-                                    If Len(DirectCast(Row1.FindControl("txtMayFoot"), TextBox).Text) <= 0 Then
+                                    If Val(DirectCast(Row1.FindControl("txtMayFoot"), TextBox).Text) <= 0 Then
                                         _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                         DirectCast(Row1.FindControl("txtMayFoot"), TextBox).Focus()
                                     Else
-                                        If Len(DirectCast(Row1.FindControl("txtJunFoot"), TextBox).Text) <= 0 Then
+                                        If Val(DirectCast(Row1.FindControl("txtJunFoot"), TextBox).Text) <= 0 Then
                                             _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                             DirectCast(Row1.FindControl("txtJunFoot"), TextBox).Focus()
                                         Else
-                                            If Len(DirectCast(Row1.FindControl("txtJulFoot"), TextBox).Text) <= 0 Then
+                                            If Val(DirectCast(Row1.FindControl("txtJulFoot"), TextBox).Text) <= 0 Then
                                                 _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                                 DirectCast(Row1.FindControl("txtJulFoot"), TextBox).Focus()
                                             Else
-                                                If Len(DirectCast(Row1.FindControl("txtAugFoot"), TextBox).Text) <= 0 Then
+                                                If Val(DirectCast(Row1.FindControl("txtAugFoot"), TextBox).Text) <= 0 Then
                                                     _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                                     DirectCast(Row1.FindControl("txtAugFoot"), TextBox).Focus()
                                                 Else
-                                                    If Len(DirectCast(Row1.FindControl("txtSepFoot"), TextBox).Text) <= 0 Then
+                                                    If Val(DirectCast(Row1.FindControl("txtSepFoot"), TextBox).Text) <= 0 Then
                                                         _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                                         DirectCast(Row1.FindControl("txtSepFoot"), TextBox).Focus()
                                                     Else
-                                                        If Len(DirectCast(Row1.FindControl("txtOctFoot"), TextBox).Text) <= 0 Then
+                                                        If Val(DirectCast(Row1.FindControl("txtOctFoot"), TextBox).Text) <= 0 Then
                                                             _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                                             DirectCast(Row1.FindControl("txtOctFoot"), TextBox).Focus()
                                                         Else
-                                                            If Len(DirectCast(Row1.FindControl("txtNovFoot"), TextBox).Text) <= 0 Then
+                                                            If Val(DirectCast(Row1.FindControl("txtNovFoot"), TextBox).Text) <= 0 Then
                                                                 _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                                                 DirectCast(Row1.FindControl("txtNovFoot"), TextBox).Focus()
                                                             Else
-                                                                If Len(DirectCast(Row1.FindControl("txtDecFoot"), TextBox).Text) <= 0 Then
+                                                                If Val(DirectCast(Row1.FindControl("txtDecFoot"), TextBox).Text) <= 0 Then
                                                                     _genFun.RunScript(Me, "ShowError('Warning','Quantity must be greater than zero');", True)
                                                                     DirectCast(Row1.FindControl("txtDecFoot"), TextBox).Focus()
 

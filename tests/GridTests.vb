@@ -24,8 +24,12 @@ Public Class GridTests
         Assert.Equal("8", _page.Cell(3, "lblDec"))
         Assert.Equal("SaveNew", _page.Field(PageClient.Row(3) & "hdnGrdMode"))
         Assert.Equal("", _page.Field(PageClient.Row(0) & "hdnGrdMode"))
+        _page.Click(PageClient.Row(3) & "btn_Edit")
+        _page.SetField(PageClient.Row(3) & "txtJan", "9")
+        _page.Click(PageClient.Row(3) & "btn_Update")
+        Assert.Equal("SaveNew", _page.Field(PageClient.Row(3) & "hdnGrdMode"))
         _page.Click("btSave")
-        Assert.Equal("OU04:8,8,8,8,8,8,8,8,8,8,8,8", Stored("T-ADD")(3))
+        Assert.Equal("OU04:9,8,8,8,8,8,8,8,8,8,8,8", Stored("T-ADD")(3))
     End Sub
 
     <Fact>
