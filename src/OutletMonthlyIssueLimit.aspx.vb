@@ -350,11 +350,11 @@ Partial Public Class OutletMonthlyIssueLimit
 
             Dim Row1 As GridViewRow = DirectCast(sender, GridView).FooterRow
             _storeIssue = New StoreIssueLimitDto
-            If Len(txtItem.Value) <= 0 Then
+            If Len(hdnItemcode.Value) <= 0 Then
                 _genFun.RunScript(Me, "ShowError('Warning','Please Select Item');", True)
                 txtItem.Focus()
             Else
-                If Len(DirectCast(Row1.FindControl("txtOutletFoot"), TextBox).Text) <= 0 Then
+                If Len(DirectCast(Row1.FindControl("hdnOutletFoot"), HtmlInputHidden).Value) <= 0 Then
                     _genFun.RunScript(Me, "ShowError('Warning','Please Select Outlet');", True)
                     DirectCast(Row1.FindControl("txtOutletFoot"), TextBox).Focus()
                 Else

@@ -33,10 +33,10 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub AddWarnsAndLeavesTheGridWhenTheItemTheOutletOrAMonthIsMissing()
+    Public Sub AddWarnsAndLeavesTheGridWhenTheItemOrTheOutletIsNotPickedOrAMonthIsMissing()
         Dim _page = Loaded("T-ADDW")
         FillFooter(_page, "8")
-        _page.SetField("txtOutletFoot", "")
+        _page.SetField("hdnOutletFoot", "")
         _page.Click("btn_Add")
         Assert.True(_page.HasScript("ShowError('Warning','Please Select Outlet');"))
         FillFooter(_page, "8")
@@ -44,7 +44,7 @@ Public Class GridTests
         _page.Click("btn_Add")
         Assert.True(_page.HasScript("ShowError('Warning','Quantity must be greater than zero');"))
         FillFooter(_page, "8")
-        _page.SetField("txtItem", "")
+        _page.SetField("hdnItemcode", "")
         _page.Click("btn_Add")
         Assert.True(_page.HasScript("ShowError('Warning','Please Select Item');"))
         Assert.Equal("Ward Store", _page.Cell(2, "lblOutlet"))
