@@ -8,7 +8,6 @@ Partial Public Class OutletMonthlyIssueLimit
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
     Dim _genFun As New GenFunction
-    Private EditMode As String = ""
     Dim _storeIssueList As List(Of StoreIssueLimitDto) = New List(Of StoreIssueLimitDto)
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not (IsPostBack) Then
@@ -32,9 +31,7 @@ Partial Public Class OutletMonthlyIssueLimit
         End If
     End Sub
     Private Sub LoadFromViewState()
-        Dim js As New Script.Serialization.JavaScriptSerializer
         Try
-            Dim _storeIssueLimit = New StoreIssueLimitDto
             rptIssueLimit.DataSource = DirectCast(Me.ViewState("Gridlist"), DataTable)
             rptIssueLimit.DataBind()
         Catch ex As Exception
@@ -103,8 +100,6 @@ Partial Public Class OutletMonthlyIssueLimit
 
     Private Sub LoadFunction()
         Dim _phStoreBll As New PharmacyStoreBLL
-        Dim _storeIssueDt As New DataTable
-        Dim _storeIssue As New StoreIssueLimitDto
         Dim _dtList As New DataTable
         Try
             If hdnItemcode.Value.Trim.Length > 0 Then
@@ -139,7 +134,7 @@ Partial Public Class OutletMonthlyIssueLimit
     Protected Sub rptIssueLimit_RowDataBound(sender As Object, e As GridViewRowEventArgs) Handles rptIssueLimit.RowDataBound
         Try
             If e.Row.RowType = DataControlRowType.DataRow Then
-                If DirectCast(e.Row.FindControl("hdngrdmode"), HtmlInputHidden).Value = "DeleteRow" Then
+                If DirectCast(e.Row.FindControl("hdnGrdMode"), HtmlInputHidden).Value = "DeleteRow" Then
                     e.Row.Visible = False
                 End If
 
@@ -162,11 +157,8 @@ Partial Public Class OutletMonthlyIssueLimit
 
     End Sub
     Protected Sub rptIssueLimit_RowDeleting(ByVal sender As System.Object, ByVal e As System.Web.UI.WebControls.GridViewDeleteEventArgs) Handles rptIssueLimit.RowDeleting
-        Dim _phStoreBll As New PharmacyStoreBLL
-        Dim _storeIssueDt As New DataTable
         Dim _dtList As DataTable
 
-        Dim js As New Script.Serialization.JavaScriptSerializer
         Dim _slNo As Integer = 1
         Dim _storeIssue As New StoreIssueLimitDto
         Dim _storeIssuelist As New List(Of StoreIssueLimitDto)
@@ -238,7 +230,6 @@ Partial Public Class OutletMonthlyIssueLimit
         Dim _dtList As DataTable
         Dim _storeIssue As New StoreIssueLimitDto
         Dim _storeIssuelist As New List(Of StoreIssueLimitDto)
-        Dim js As New Script.Serialization.JavaScriptSerializer
         Try
 
             For Each Row As GridViewRow In rptIssueLimit.Rows
@@ -311,7 +302,6 @@ Partial Public Class OutletMonthlyIssueLimit
     Protected Sub rptIssueLimit_RowCommand(sender As Object, e As GridViewCommandEventArgs) Handles rptIssueLimit.RowCommand
         Dim _storeIssue As New StoreIssueLimitDto
         Dim _storeIssuelist As New List(Of StoreIssueLimitDto)
-        Dim js As New Script.Serialization.JavaScriptSerializer
         Dim _slNo As Integer = 1
         If (e.CommandName = "Add") Then
             Dim _dtList As DataTable
