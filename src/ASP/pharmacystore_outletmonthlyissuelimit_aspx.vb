@@ -213,15 +213,11 @@ Namespace ASP
             parser.AddParsedSubObject(New LiteralControl(ItemIndent & ItemEnd))
         End Sub
 
-        Private Sub ApplySlnoItemStyle(style As TableItemStyle)
-        End Sub
-
         Private Function BuildSlnoField() As TemplateField
             Dim field As New TemplateField()
             field.ItemTemplate = New CompiledBindableTemplateBuilder(AddressOf BuildSlnoItemTemplate, Nothing)
             field.FooterTemplate = New CompiledTemplateBuilder(AddressOf BuildSlnoFooterTemplate)
             field.HeaderText = "SL#"
-            ApplySlnoItemStyle(field.ItemStyle)
             Return field
         End Function
 
@@ -265,7 +261,7 @@ Namespace ASP
 
         Public Sub BindGridModeHidden(sender As Object, e As EventArgs)
             Dim hdn As HtmlInputHidden = CType(sender, HtmlInputHidden)
-            hdn.Value = Convert.ToString(If(Not IsDBNull(Eval("Delete")) AndAlso Eval("Delete") = True, "DeleteRow", If(Not IsDBNull(Eval("SaveNew")) AndAlso Eval("SaveNew") = True, "SaveNew", If(Not IsDBNull(Eval("Update")) AndAlso Eval("Update") = True, "Update", ""))), CultureInfo.CurrentCulture)
+            hdn.Value = If(Not IsDBNull(Eval("Delete")) AndAlso Eval("Delete") = True, "DeleteRow", If(Not IsDBNull(Eval("SaveNew")) AndAlso Eval("SaveNew") = True, "SaveNew", If(Not IsDBNull(Eval("Update")) AndAlso Eval("Update") = True, "Update", "")))
         End Sub
 
         Private Sub BuildOutletItemTemplate(container As Control)
@@ -1256,7 +1252,7 @@ Namespace ASP
 
         Public Sub BindDecYearHidden(sender As Object, e As EventArgs)
             Dim hdn As HtmlInputHidden = CType(sender, HtmlInputHidden)
-            hdn.Value = Convert.ToString(New GenFunction().GetDateString(CDate(Eval("OLN_YEAR")), "dd/MM/yyyy"), CultureInfo.CurrentCulture)
+            hdn.Value = New GenFunction().GetDateString(CDate(Eval("OLN_YEAR")), "dd/MM/yyyy")
         End Sub
 
         Private Sub BuildDecItemTemplate(container As Control)
@@ -1329,7 +1325,7 @@ Namespace ASP
 
         Public Sub BindDecEditYearHidden(sender As Object, e As EventArgs)
             Dim hdn As HtmlInputHidden = CType(sender, HtmlInputHidden)
-            hdn.Value = Convert.ToString(New GenFunction().GetDateString(CDate(Eval("OLN_YEAR")), "dd/MM/yyyy"), CultureInfo.CurrentCulture)
+            hdn.Value = New GenFunction().GetDateString(CDate(Eval("OLN_YEAR")), "dd/MM/yyyy")
         End Sub
 
         Private Sub BuildDecEditTemplate(container As Control)
